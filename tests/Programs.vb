@@ -1,0 +1,29 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>Starts the built programs as a user would, under Mono, from the test's folder.</summary>
+Friend Module Programs
+    Friend ReadOnly Folder As String = AppDomain.CurrentDomain.BaseDirectory
+    Friend ReadOnly LogFile As String = Path.Combine(Folder, "log.txt")
+
+    Friend Function Start(exe As String, ParamArray args As String()) As Process
+        Dim info As New ProcessStartInfo("mono", String.Join(" ", {exe}.Concat(args).Select(Function(a) """" & a & """")))
+        info.UseShellExecute = False
+        info.RedirectStandardOutput = True
+        info.EnvironmentVariables("MONO_IOMAP") = "all"
+        info.EnvironmentVariables("PATH") = Folder & ":" & info.EnvironmentVariables("PATH")
+        Return Process.Start(info)
+    End Function
+
+    ''' <summary>Runs MasterTemplate.exe to its end and returns its exit code.</summary>
+    Friend Function RunProgram(ParamArray args As String()) As Integer
+        Using program = Start(Path.Combine(Folder, "MasterTemplate.exe"), args)
+            program.StandardOutput.ReadToEnd()
+            If Not program.WaitForExit(60000) Then program.Kill() : Assert.Fail("the program did not end")
+            Return program.ExitCode
+        End Using
+    End Function
+
+    Friend Function LogLength() As Long
+        Return If(File.Exists(LogFile), New FileInfo(LogFile).Length, 0)
+    End Function
+End Module
