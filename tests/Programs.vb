@@ -1,3 +1,6 @@
+Imports System.Net
+Imports System.Net.Sockets
+
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>Starts the built programs as a user would, under Mono, from the test's folder.</summary>
@@ -10,7 +13,7 @@ Friend Module Programs
         info.UseShellExecute = False
         info.RedirectStandardOutput = True
         info.EnvironmentVariables("MONO_IOMAP") = "all"
-        info.EnvironmentVariables("PATH") = Folder & ":" & info.EnvironmentVariables("PATH")
+        info.EnvironmentVariables("PATH") = Path.GetFullPath(Path.Combine(Folder, "../../../../stubs/bin")) & ":" & info.EnvironmentVariables("PATH")
         Return Process.Start(info)
     End Function
 
@@ -26,4 +29,30 @@ Friend Module Programs
     Friend Function LogLength() As Long
         Return If(File.Exists(LogFile), New FileInfo(LogFile).Length, 0)
     End Function
+
+    Friend Function NewFolder() As String
+        Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+    End Function
 End Module
+
+''' <summary>The SQL Server stand-in on a free loopback port, with its scripts run in the catalog.</summary>
+Friend Class Server
+    Implements IDisposable
+    Private ReadOnly process As Process
+    Friend ReadOnly Instance As String
+
+    Friend Sub New(catalog As String, ParamArray scripts As String())
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        Dim port = CType(listener.LocalEndpoint, IPEndPoint).Port.ToString()
+        listener.Stop()
+        process = Start(Path.Combine(Folder, "SqlServer.exe"), {port, NewFolder(), catalog}.Concat(scripts.Select(Function(s) Path.Combine(Folder, s))).ToArray())
+        process.StandardOutput.ReadLine()
+        Instance = "127.0.0.1," & port
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        process.Kill()
+        process.Dispose()
+    End Sub
+End Class
