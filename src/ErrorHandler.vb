@@ -13,7 +13,7 @@ Module ErrorHandler
 
 
         If File.Exists(STR_MYAPP_PATH & "\log.txt") = False Then
-            File.Create(STR_MYAPP_PATH & "log.txt")
+            File.Create(STR_MYAPP_PATH & "\log.txt").Close()
         End If
         errStreamWtr = New StreamWriter(STR_MYAPP_PATH & "\log.txt", True)
 

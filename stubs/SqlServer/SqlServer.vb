@@ -97,7 +97,7 @@ Module SqlServer
             Dim tokens As New MemoryStream, w As New BinaryWriter(tokens)
             Dim text = Encoding.Unicode.GetBytes(ex.Message)
             w.Write(CByte(&HAA))
-            w.Write(CUShort(15 + text.Length))
+            w.Write(CUShort(14 + text.Length))
             w.Write(50000)
             w.Write(New Byte() {1, 16})
             w.Write(CUShort(text.Length \ 2))
