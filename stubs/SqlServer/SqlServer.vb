@@ -147,8 +147,9 @@ Module SqlServer
         w.Write(CUShort(reader.FieldCount))
         Dim whole(reader.FieldCount - 1) As Boolean
         For c = 0 To reader.FieldCount - 1
-            whole(c) = rows.Count > 0 AndAlso rows.All(Function(row) IsDBNull(row(c)) OrElse
-                (Type.GetTypeCode(row(c).GetType()) >= TypeCode.SByte AndAlso Type.GetTypeCode(row(c).GetType()) <= TypeCode.UInt64))
+            Dim column = c
+            whole(c) = rows.Count > 0 AndAlso rows.All(Function(row) IsDBNull(row(column)) OrElse
+                (Type.GetTypeCode(row(column).GetType()) >= TypeCode.SByte AndAlso Type.GetTypeCode(row(column).GetType()) <= TypeCode.UInt64))
             w.Write(0)
             w.Write(CUShort(1))
             w.Write(If(whole(c), New Byte() {&H26, 8}, New Byte() {&HE7, &H40, &H1F, 9, 4, &HD0, 0, &H34}))
