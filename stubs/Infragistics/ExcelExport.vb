@@ -38,8 +38,9 @@ Namespace Win.UltraWinGrid.ExcelExport
                 End If
                 Dim cells = sheet.CreateRow(r + 1)
                 For c = 0 To row.Values.Length - 1
-                    cells.CreateCell(c).SetCellValue(row.Values(c).ToString())
-                    cells.GetCell(c).CellStyle = style
+                    Dim cell = cells.CreateCell(c)
+                    cell.SetCellValue(row.Values(c).ToString())
+                    cell.CellStyle = style
                 Next
             Next
             Using file As New FileStream(fileName, FileMode.Create)

@@ -58,7 +58,8 @@ Module SqlServer
                         db = Open(Encoding.Unicode.GetString(data, BitConverter.ToUInt16(data, 68), BitConverter.ToUInt16(data, 70) * 2))
                         Send(stream, LoginAck())
                     Case &H1 ' SQL batch: the text follows the ALL_HEADERS block
-                        Send(stream, Batch(db, Encoding.Unicode.GetString(data, BitConverter.ToInt32(data, 0), data.Length - BitConverter.ToInt32(data, 0))))
+                        Dim headers = BitConverter.ToInt32(data, 0)
+                        Send(stream, Batch(db, Encoding.Unicode.GetString(data, headers, data.Length - headers)))
                 End Select
             Loop
         End Using
