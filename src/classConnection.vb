@@ -13,7 +13,7 @@ Public Class classConnection
         Try
             SQLCONN = New SqlConnection()
             With SQLCONN
-                .ConnectionString = "data source=" & INSTANCE & ";Initial Catalog= " & dbname & ";User Id=sa;Password=YOUR_PASSWORD;"
+                .ConnectionString = "data source=" & INSTANCE & ";Initial Catalog= " & dbname & ";" & My.Settings.DBLogin
             End With
             SQLCMD = New SqlCommand()
             SQLCMD.Connection = SQLCONN

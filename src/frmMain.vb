@@ -56,7 +56,7 @@ Public Class frmMain
             GRD.DataSource = VCaption
 
         Catch ex As Exception
-            ' Errors are only logged, so the export below still runs.
+            ' WriteErrorLog with stoprun True ends the program, so no export follows.
             ErrorHandler.WriteErrorLog("Function method", "LoadMasterDTLinGRID", ex.Message, True)
         End Try
     End Sub

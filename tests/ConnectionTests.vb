@@ -4,7 +4,9 @@ Public Class ConnectionTests
         Using server As New Server("Helpers")
             INSTANCE = server.Instance
             dbname = "Helpers"
+            Global.MasterTemplate.My.MySettings.Default("DBLogin") = "User Id=reader;Password=x;"
             clsobj.DBConnection()
+            Assert.Equal("reader", New SqlClient.SqlConnectionStringBuilder(SQLCONN.ConnectionString).UserID)
             clsobj.ExecuteQry("CREATE TABLE Doses (id int, name varchar(20))")
             clsobj.ExecuteQry("INSERT INTO Doses VALUES (7, 'seven'), (5, 'five')")
             clsobj.ExecuteQryUHE("INSERT INTO Missing VALUES (1)")

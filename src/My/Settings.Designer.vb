@@ -43,6 +43,14 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
+        Public ReadOnly Property DBLogin() As String
+            Get
+                Return CType(Me("DBLogin"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 
