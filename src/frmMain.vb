@@ -60,7 +60,7 @@ Public Class frmMain
             ErrorHandler.WriteErrorLog("Function method", "LoadMasterDTLinGRID", ex.Message, True)
         End Try
     End Sub
-    Sub ExportCSV(ByVal str As String)
+    Sub ExportExcel(ByVal str As String)
         Try
             UGExcelExporter.Export(GRD, str)
         Catch ex As Exception
@@ -100,7 +100,7 @@ Public Class frmMain
             LoadMasterDTLinGRID()
             If Not Directory.Exists(ExcelPath) Then Directory.CreateDirectory(ExcelPath)
             ' Example: folder C:\T and sheet Item give C:\T\MASTER_IMPORT_Item.XLS.
-            ExportCSV(ExcelPath & "\" & "MASTER_IMPORT_" & StName & ".XLS")
+            ExportExcel(ExcelPath & "\" & "MASTER_IMPORT_" & StName & ".XLS")
             Process.Start("explorer.exe", ExcelPath)
             ' The program ends inside Load, so the form is never shown.
             Me.Dispose()
