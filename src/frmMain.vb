@@ -5,7 +5,7 @@ Public Class frmMain
     End Sub
     Sub LoadMasterDTLinGRID()
         Try
-            Dim dt As New DataTable
+            Dim dt As DataTable
             Dim Querystring As String = ""
             ' Required fields sort first (Col_Cant_Hide desc). Category columns come only from the
             ' second half, captioned from med_category_hdr for this vertical; the first half
@@ -43,7 +43,7 @@ Public Class frmMain
 
             ' TempTbl is dropped first so its columns match the current master's fields.
             clsobj.ExecuteQry("IF  EXISTS (SELECT * FROM sys.objects WHERE object_id = OBJECT_ID(N'[dbo].[TempTbl]') AND type in (N'U')) DROP TABLE [dbo].[TempTbl]", Nothing, True)
-            clsobj.ExecuteQry("Create table TempTbl( " & Mid(tblColumns, 1, Len(tblColumns)) & ")", Nothing, True)
+            clsobj.ExecuteQry("Create table TempTbl( " & tblColumns & ")", Nothing, True)
             ' Len - 1 drops the trailing comma, e.g. "'Caption','x'," becomes "'Caption','x'".
             clsobj.ExecuteQry("insert into TempTbl values( " & Mid(Caption, 1, Len(Caption) - 1) & ")", Nothing, True)
             clsobj.ExecuteQry("insert into TempTbl values( " & Mid(DefaultValue, 1, Len(DefaultValue) - 1) & ")", Nothing, True)
@@ -52,8 +52,7 @@ Public Class frmMain
             clsobj.ExecuteQry("insert into TempTbl values( " & Mid(ColumnType, 1, Len(ColumnType) - 1) & ")", Nothing, True)
 
 
-            Dim VCaption = clsobj.GetDataTable("Select * from TempTbl", Nothing)
-            GRD.DataSource = VCaption
+            GRD.DataSource = clsobj.GetDataTable("Select * from TempTbl", Nothing)
 
         Catch ex As Exception
             ' WriteErrorLog with stoprun True ends the program, so no export follows.
